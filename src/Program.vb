@@ -68,14 +68,14 @@ Module Program
         Dim NameUrl As String = "http://www.shop.example/"
         Try
 
-            System.Diagnostics.Process.Start(NameUrl)
+            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo(NameUrl) With {.UseShellExecute = True})
         Catch ex As Exception
         End Try
     End Sub
     Sub OpenWP()
         Dim NameUrl As String = "http://www.shop.example/count-item/click.php?id=64"
         Try
-            System.Diagnostics.Process.Start(NameUrl)
+            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo(NameUrl) With {.UseShellExecute = True})
             Sleep(1000)
         Catch ex As Exception
         End Try
