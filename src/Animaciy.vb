@@ -144,7 +144,7 @@ Module Animaciy
                 spriteBatch.Draw(PoleT, New Vector2(DvigF.X + 5, DvigF.Y + 5), New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(0, 0, 0, 36))
                 spriteBatch.Draw(PoleT, DvigF, New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.White)
 
-                If DvigO Then spriteBatch.Draw(PoleT, DvigF, New Rectangle(640, 400 + Strana * 80, 80, 80), Color.FromNonPremultiplied(255, 255, 255, 210))
+                If DvigO Then spriteBatch.Draw(PoleT, DvigF, New Rectangle(640, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(255, 255, 255, 210))
             Else
                 TimS -= 0.07 * fps
                 If TimS < 0 Then
@@ -155,7 +155,7 @@ Module Animaciy
                 spriteBatch.Draw(PoleT, New Vector2(DvigF.X + 5, DvigF.Y + 5), New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(0, 0, 0, 36))
                 spriteBatch.Draw(PoleT, DvigF, New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.Green)
 
-                If DvigO Then spriteBatch.Draw(PoleT, DvigF, New Rectangle(640, 400 + Strana * 80, 80, 80), Color.FromNonPremultiplied(255, 255, 255, 210))
+                If DvigO Then spriteBatch.Draw(PoleT, DvigF, New Rectangle(640, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(255, 255, 255, 210))
 
             End If
         End If
