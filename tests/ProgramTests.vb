@@ -25,12 +25,19 @@ Public Class ProgramTests
     End Function
 
     ''' <summary>
+    ''' The game's window, or "" while it has none.
+    ''' </summary>
+    Private Shared Function WindowOf(game As Process) As String
+        Return GameFixture.Xdotool($"search --all --pid {game.Id} --name ^ATAKA$").Split(vbLf).First()
+    End Function
+
+    ''' <summary>
     ''' Presses Exit on the menu of the game's window until the program has ended.
     ''' </summary>
     Private Shared Sub PressExit(game As Process)
         Dim clock = Stopwatch.StartNew()
         Do Until game.WaitForExit(500) Or clock.ElapsedMilliseconds > 60000
-            Dim window = GameFixture.Xdotool($"search --all --pid {game.Id} --name ^ATAKA$").Split(vbLf).First()
+            Dim window = WindowOf(game)
             If window <> "" Then
                 GameFixture.Xdotool($"mousemove --window {window} 100 440 mousedown 1")
                 Threading.Thread.Sleep(200)
@@ -44,7 +51,8 @@ Public Class ProgramTests
     Public Sub TheGameStartsWithItsSettingsAndRefusesASecondCopy()
         IO.File.WriteAllLines(SettingsFile, {"[Re]", "L=4", "[Menu]", "Full=0", "Rek=7"})
         Dim game = Start()
-        Do Until GameFixture.Xdotool($"search --all --pid {game.Id} --name ^ATAKA$") <> "" Or game.HasExited
+        Dim clock = Stopwatch.StartNew()
+        Do Until WindowOf(game) <> "" Or game.HasExited Or clock.ElapsedMilliseconds > 60000
             Threading.Thread.Sleep(200)
         Loop
         Assert.True(Start().WaitForExit(20000))
