@@ -79,6 +79,8 @@ Public Class Game1
     End Sub
     Protected Overrides Sub Update(ByVal gameTime As GameTime)
 
+        ' NAU is the map cell under tM at the last draw, so it no longer holds once the pointer moves.
+        If tM.X <> Mouse.GetState().X Or tM.Y <> Mouse.GetState().Y Then KartaUr.NAU = 0
         tM.X = Mouse.GetState().X
         tM.Y = Mouse.GetState().Y
 
@@ -152,9 +154,8 @@ Public Class Game1
 
                         End If
 
-                        ' NAU holds the last map cell the cursor passed over while drawing, which
-                        ' is not necessarily the cell under this click. It is 0 until a cell has
-                        ' been hovered. It is clamped to the 18 cells.
+                        ' NAU holds the map cell under the cursor at the last draw, or 0 when
+                        ' there is none or the cursor has moved since. It is clamped to the 18 cells.
                         If KartaUr.NAU > 18 Then
                             KartaUr.NAU = 18
                         End If

@@ -27,8 +27,8 @@ Module KartaUr
                 pos.Y = 78 + row * 112
                 ii = ii + 1
 
-                ' Hit testing happens here while drawing, so NAU changes only while the cursor is
-                ' over a cell and otherwise keeps its old value.
+                ' Hit testing happens here while drawing, so NAU is set only while the cursor is
+                ' over a cell; DrawGame clears it every frame before.
                 If tM.X > pos.X And tM.X < pos.X + 118 And tM.Y > pos.Y And tM.Y < pos.Y + 108 Then
 
                     NAU = ii 'проверка клетки и присвоение номер

@@ -31,6 +31,13 @@ Public Class GameFixture
     ''' </summary>
     Public Sub Click(x As Integer, y As Integer)
         Hover(x, y)
+        Press()
+    End Sub
+
+    ''' <summary>
+    ''' Presses and releases the left button where the pointer is, a frame each.
+    ''' </summary>
+    Public Sub Press()
         Xdotool("mousedown 1")
         Frame()
         Xdotool("mouseup 1")

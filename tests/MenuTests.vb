@@ -60,5 +60,10 @@ Public Class MenuTests
         Scene = 5
         G.Click(400, 440) ' back
         Assert.Equal(3, Scene)
+        Scene = 5
+        G.Hover(201, 132) ' level 2, then back in the same frame as the press
+        Mouse.SetPosition(400, 440)
+        G.Press()
+        Assert.Equal(3, Scene)
     End Sub
 End Class
