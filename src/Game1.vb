@@ -79,10 +79,12 @@ Public Class Game1
     End Sub
     Protected Overrides Sub Update(ByVal gameTime As GameTime)
 
-        ' NAU is the map cell under tM at the last draw, so it no longer holds once the pointer moves.
-        If tM.X <> Mouse.GetState().X Or tM.Y <> Mouse.GetState().Y Then KartaUr.NAU = 0
+        Dim drawnAt As Vector2 = tM
         tM.X = Mouse.GetState().X
         tM.Y = Mouse.GetState().Y
+        ' NAU is the map cell under the pointer at the last draw, so it no longer holds once the
+        ' pointer moves.
+        If tM <> drawnAt Then KartaUr.NAU = 0
 
         ' A click acts only on the frame the button goes down. kM stays 1 while the button is
         ' held, so holding it never repeats an action, and kM is cleared on release.
