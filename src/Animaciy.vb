@@ -48,8 +48,8 @@ Module Animaciy
         End If
 
         Dvig = True
-        ' VseT is the time budget. At 0.3 * fps per call, 210 lasts 700 calls with fps = 1, but a
-        ' move ends sooner once it arrives.
+        ' VseT is the time budget. At 0.3 * frameMs per call, 210 lasts 700 calls with frameMs = 1,
+        ' but a move ends sooner once it arrives.
         VseT = 210
         Scene = 8
     End Sub
@@ -109,7 +109,7 @@ Module Animaciy
 
     Sub Anima()
         If Isc Then
-            IscVid -= 0.7 * fps
+            IscVid -= 0.7 * frameMs
             If IscVid < 0 Then IscVid = 0
             ' Once the fade reaches 0 the sprite is no longer drawn, though Isc stays set until
             ' VseT runs out.
@@ -118,10 +118,10 @@ Module Animaciy
         End If
         If Dvig Then
             ' Each axis steps on its own, so a move goes diagonally until one axis lines up.
-            If DvigF.X < DvigC.X Then DvigF.X += 0.2 * fps
-            If DvigF.X > DvigC.X Then DvigF.X -= 0.2 * fps
-            If DvigF.Y < DvigC.Y Then DvigF.Y += 0.2 * fps
-            If DvigF.Y > DvigC.Y Then DvigF.Y -= 0.2 * fps
+            If DvigF.X < DvigC.X Then DvigF.X += 0.2 * frameMs
+            If DvigF.X > DvigC.X Then DvigF.X -= 0.2 * frameMs
+            If DvigF.Y < DvigC.Y Then DvigF.Y += 0.2 * frameMs
+            If DvigF.Y > DvigC.Y Then DvigF.Y -= 0.2 * frameMs
 
             spriteBatch.Draw(PoleT, New Vector2(DvigF.X + 5, DvigF.Y + 5), New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(0, 0, 0, 36))
             spriteBatch.Draw(PoleT, DvigF, New Rectangle(DvigR * 80, 400 + DvigS * 80, 80, 80), Color.White)
@@ -136,7 +136,7 @@ Module Animaciy
             If Not TimB Then
                 ' TimS ramps from 0 to 5 and back, and TimB flips at each end. The shooter
                 ' alternates white and green while the target alternates red and white in step.
-                TimS += 0.07 * fps
+                TimS += 0.07 * frameMs
                 If TimS > 5 Then
                     TimB = True
                     TimS = 5
@@ -146,7 +146,7 @@ Module Animaciy
 
                 If DvigO Then spriteBatch.Draw(PoleT, DvigF, New Rectangle(640, 400 + DvigS * 80, 80, 80), Color.FromNonPremultiplied(255, 255, 255, 210))
             Else
-                TimS -= 0.07 * fps
+                TimS -= 0.07 * frameMs
                 If TimS < 0 Then
                     TimB = False
                     TimS = 0
@@ -178,7 +178,7 @@ Module Animaciy
             Obst = False
             Scene = 7
         Else
-            VseT -= 0.3 * fps
+            VseT -= 0.3 * frameMs
         End If
     End Sub
 

@@ -17,8 +17,8 @@ Public Class Game1
         graphics.PreferredBackBufferHeight = 480
 
 
-        ' With a variable time step, Update and Draw run once per frame, so fps follows real frame
-        ' time.
+        ' With a variable time step, Update and Draw run once per frame, so frameMs follows real
+        ' frame time.
         Me.IsFixedTimeStep = False 'выключаем диллей update
         Me.IsMouseVisible = True 'включаем вис мыши
         Me.Window.Title = "ATAKA" 'заголовок окна
@@ -273,9 +273,8 @@ Public Class Game1
             Naj = False
         End If
 
-        ' Holds the last frame's duration in milliseconds, not a frame rate. At 60 frames per
-        ' second it is about 16.7.
-        fps = gameTime.ElapsedGameTime.TotalMilliseconds
+        ' The last frame's duration in milliseconds: at 60 frames per second about 16.7.
+        frameMs = gameTime.ElapsedGameTime.TotalMilliseconds
 
         MyBase.Update(gameTime)
     End Sub

@@ -4,7 +4,7 @@ Imports Microsoft.Xna.Framework.Audio
 
 Module ResursGame
     Public Rnd As New Random
-    Public fps As Single
+    Public frameMs As Single
     Public Scene As Integer = 3
     '--------------------------
     'Ресурсы
