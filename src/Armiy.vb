@@ -35,7 +35,7 @@ Public Class Armiy
                 If Tip < 2 Then
                     DrawShturm()
                 ElseIf Tip = 2 Then
-                    DrawObstreTank()
+                    DrawObstrelTank()
                 ElseIf Tip < 5 Then
                     DrawObstrel()
                 ElseIf Tip = 5 Then
@@ -200,7 +200,7 @@ Public Class Armiy
         End If
     End Sub
     ''' <summary>
-    ''' Shelling covers a square area including diagonals: radius 2 here (5×5), 1 for DrawObstreTank
+    ''' Shelling covers a square area including diagonals: radius 2 here (5×5), 1 for DrawObstrelTank
     ''' (3×3) and 3 for DrawObstrelRSZO (7×7). Squares off the board are skipped. The unit's own
     ''' square never qualifies because only Strana 0 units reach here.
     ''' </summary>
@@ -240,7 +240,7 @@ Public Class Armiy
             Next
         Next
     End Sub
-    Private Sub DrawObstreTank()
+    Private Sub DrawObstrelTank()
         For i = Y - 1 To Y + 1
             For l = X - 1 To X + 1
                 If i > -1 And i < 6 And l > -1 And l < 8 Then

@@ -228,17 +228,17 @@ Module VragHod
                 'Танк
             Case 5
                 Pricel(index, 3)
-                DvigGtad(index)
-                DvigGtadVverh(index)
-                DvigGtadVniz(index)
+                DvigGrad(index)
+                DvigGradVverh(index)
+                DvigGradVniz(index)
         End Select
     End Sub
 
     ''' <summary>
-    ''' A tank moves only to an empty cell whose layer-0 value is in 100..120. Left scores 18, which
-    ''' beats every approach move and some attacks; up scores 2 and down 3.
+    ''' A rocket launcher moves only to an empty cell whose layer-0 value is in 100..120. Left scores
+    ''' 18, which beats every approach move and some attacks; up scores 2 and down 3.
     ''' </summary>
-    Private Sub DvigGtad(index As Integer)
+    Private Sub DvigGrad(index As Integer)
         Dim ind As Integer = -1
         Dim fl As Boolean = False
         Dim x = A(index).X
@@ -254,7 +254,7 @@ Module VragHod
         End If
     End Sub
 
-    Private Sub DvigGtadVverh(index As Integer)
+    Private Sub DvigGradVverh(index As Integer)
         Dim ind As Integer = -1
         Dim fl As Boolean = False
         Dim x = A(index).X
@@ -271,7 +271,7 @@ Module VragHod
 
     End Sub
 
-    Private Sub DvigGtadVniz(index As Integer)
+    Private Sub DvigGradVniz(index As Integer)
         Dim ind As Integer = -1
         Dim fl As Boolean = False
         Dim x = A(index).X
@@ -298,8 +298,8 @@ Module VragHod
 
         ' A melee attack on an adjacent player unit means moving onto its cell, which destroys it
         ' in Hodim. Defending units and cells with layer-0 value 200 are skipped. Score =
-        ' Reiting(target Tip) - target Pausa; e.g. a tank (33) with Pausa 2 scores 31. The grid is
-        ' x 0..7, y 0..5.
+        ' Reiting(target Tip) - target Pausa; e.g. a rocket launcher (33) with Pausa 2 scores 31.
+        ' The grid is x 0..7, y 0..5.
         If x > 0 AndAlso (Pole.P(x - 1, y, 1) > -1 And Pole.P(x - 1, y, 1) < 20 And Pole.P(x - 1, y, 0) <> 200) Then
             i = A(Pole.P(x - 1, y, 1)).Tip
             fl = A(Pole.P(x - 1, y, 1)).Oborona
