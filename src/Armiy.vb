@@ -6,7 +6,7 @@ Imports Microsoft.Xna.Framework
 ''' </summary>
 Public Class Armiy
     Public Strana As Integer
-    Public Tip As Integer = - 1
+    Public Tip As Integer = -1
     Public Hod As Boolean = False
     Public Pausa As Integer = 0
     Public Oborona As Boolean = False

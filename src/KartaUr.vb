@@ -13,7 +13,6 @@ Module KartaUr
     Public Level As Integer = 1
 
     Sub KartUrDraw()
-        Dim i As Integer = 0 'номер уровня начальный
         Dim ii As Integer = 0 'номер клетки на карте
         Dim pos As New Vector2
         Dim sOff As Single = 0

@@ -102,13 +102,12 @@ Module Pole
     Private Function Doroga(ByVal x As Integer, ByVal y As Integer) As Boolean
 
 
-        Dim d As Boolean = False
         If x < 0 Or x > 7 Or y < 0 Or y > 5 Then Return True
 
         If P(x, y, 0) > 99 And P(x, y, 0) < 121 Then
             Return True
         End If
-        Return d
+        Return False
     End Function
     ''' <summary>
     ''' Empties the field, resets all 80 units and clears the selected tile. Call it before Map,

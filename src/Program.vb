@@ -43,7 +43,6 @@ Module Program
         Return (UBound(procs) > 0)
     End Function
     Private Sub Reklama()
-        Dim fil As String = CurDir() & "\vallevo.exe"
         Try
             ' Opens the page when the counter is 3, 5 or 7, which is three launches out of every
             ' eight.
