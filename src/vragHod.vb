@@ -239,8 +239,6 @@ Module VragHod
     ''' 18, which beats every approach move and some attacks; up scores 2 and down 3.
     ''' </summary>
     Private Sub DvigGrad(index As Integer)
-        Dim ind As Integer = -1
-        Dim fl As Boolean = False
         Dim x = A(index).X
         Dim y = A(index).Y
 
@@ -255,8 +253,6 @@ Module VragHod
     End Sub
 
     Private Sub DvigGradVverh(index As Integer)
-        Dim ind As Integer = -1
-        Dim fl As Boolean = False
         Dim x = A(index).X
         Dim y = A(index).Y
 
@@ -272,8 +268,6 @@ Module VragHod
     End Sub
 
     Private Sub DvigGradVniz(index As Integer)
-        Dim ind As Integer = -1
-        Dim fl As Boolean = False
         Dim x = A(index).X
         Dim y = A(index).Y
 
@@ -415,42 +409,37 @@ Module VragHod
     End Sub
 
     Private Sub Pricel(index As Integer, d As Integer)
-        Dim i As Integer = -1
-        Dim fl As Boolean = False
-        Dim ind As Integer = 0
+        Dim bonus As Integer = 0
         Dim x = A(index).X
         Dim y = A(index).Y
         Dim proverka As Integer = 0
         For j As Integer = 0 To 19
-            Dim ppp As Armiy = A(j)
+            Dim vrag As Armiy = A(j)
             ' A target qualifies if both |dx| and |dy| are at most d, a square around the shooter
             ' rather than a cross.
-            If ppp.Tip > -1 AndAlso Math.Abs(x - ppp.X) <= d And Math.Abs(y - ppp.Y) <= d Then
-                proverka = Math.Abs(x - ppp.X)
-                If Math.Abs(y - ppp.Y) < proverka Then proverka = Math.Abs(y - ppp.Y)
+            If vrag.Tip > -1 AndAlso Math.Abs(x - vrag.X) <= d And Math.Abs(y - vrag.Y) <= d Then
+                proverka = Math.Abs(x - vrag.X)
+                If Math.Abs(y - vrag.Y) < proverka Then proverka = Math.Abs(y - vrag.Y)
                 proverka = 5 - proverka
 
-                i = ppp.Tip
-                fl = ppp.Oborona
-                If Not fl Then
-                    ind = 1
+                If Not vrag.Oborona Then
+                    bonus = 1
                 Else
-                    ind = 3
+                    bonus = 3
                 End If
                 ' Score = ReitingO(Tip) - Pausa + target X + 1 (3 if defending) + (5 - smaller of
                 ' |dx|, |dy|). Example: Tip 0, Pausa 0, X = 4, not defending, dx = 2, dy = 1 gives
                 ' 18 + 4 + 1 + 4 = 27. Targets at larger X and defending targets rate higher.
-                If Pole.P(ppp.X, ppp.Y, 0) <> 200 AndAlso ReitingO(i) - ppp.Pausa + ppp.X + ind + proverka > vA Then
-                    vA = ReitingO(i) - ppp.Pausa + ppp.X + ind + proverka
+                If Pole.P(vrag.X, vrag.Y, 0) <> 200 AndAlso ReitingO(vrag.Tip) - vrag.Pausa + vrag.X + bonus + proverka > vA Then
+                    vA = ReitingO(vrag.Tip) - vrag.Pausa + vrag.X + bonus + proverka
                     vIv = j
                     vI = index
-                    vX = ppp.X
-                    vY = ppp.Y
+                    vX = vrag.X
+                    vY = vrag.Y
                     vH = False
                     ataka = True
                 End If
             End If
-            ppp = Nothing
         Next
     End Sub
 
@@ -671,20 +660,18 @@ Module VragHod
     ''' if there is none.
     ''' </summary>
     Private Function Blizko(index As Integer, d As Integer) As Integer
-        Dim r As Integer = -1
         Dim i As Integer
         Dim x = A(index).X
         Dim y = A(index).Y
 
         For i = 0 To 19
-            Dim ppp As Armiy = A(i)
-            If ppp.Tip > -1 AndAlso Math.Abs(x - ppp.X) <= d And Math.Abs(y - ppp.Y) <= d Then
+            Dim vrag As Armiy = A(i)
+            If vrag.Tip > -1 AndAlso Math.Abs(x - vrag.X) <= d And Math.Abs(y - vrag.Y) <= d Then
                 Return i
             End If
-            ppp = Nothing
         Next
 
-        Return r
+        Return -1
     End Function
 
 End Module
