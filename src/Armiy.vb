@@ -214,8 +214,8 @@ Public Class Armiy
                                 spriteBatch.Draw(PoleT, New Vector2(l * 80, i * 80), New Rectangle(560, 0, 80, 80), Color.Coral)
                                 ' Shell targets store 100 plus the firing unit's layer-1 value, so
                                 ' a unit with value 3 writes 103. A move or assault target stores
-                                ' the plain value instead. Layer 2 is only written here and in the
-                                ' other target methods, never cleared.
+                                ' the plain value instead. SnytVidelenie clears layer 2 after each
+                                ' click.
                                 Pole.P(l, i, 2) = 100 + Pole.P(X, Y, 1)
                             End If
                         End If
